@@ -430,11 +430,11 @@ Public Class Form1
 
     ''' <summary>
     ''' Closes the port while another window has focus, but leaves Connected at 1 so Form1_GotFocus
-    ''' can reopen it.
+    ''' can reopen it. Focus moving to the form's own menu keeps the port open for Timer1_Tick.
     ''' </summary>
     Private Sub Form1_LostFocus(sender As Object, e As EventArgs) Handles Me.LostFocus
 
-        If SerialPort1.IsOpen Then
+        If SerialPort1.IsOpen And Not MenuStrip1.ContainsFocus Then
             SerialPort1.Close()
             focusconnect = 0
             connectImage()
