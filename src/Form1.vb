@@ -88,6 +88,12 @@ Public Class Form1
             keystatus(i) = 1
         Next
 
+        ' The picture handlers rebuild only the rows (and the F1/F2 pictures byte 11), so the frame
+        ' starts with its header and byte 11 set.
+        sOut(0) = 1
+        sOut(1) = 2
+        sOut(11) = (1 * keystatus(49)) Or (2 * keystatus(50)) Or 192
+
         PictureBox1.Show()
 
         Dim ports() As String
@@ -241,9 +247,16 @@ Public Class Form1
             If lastsOut(i) <> sOut(i) Then changed = 1
         Next
 
-        ' Nothing is written while not connected, even though the frame changed.
+        ' Nothing is written while not connected, even though the frame changed. A port that fails
+        ' the write, as when its adapter is unplugged, is closed and the user disconnected.
         If (changed = 1) And (Connected = 1) Then
-            SerialPort1.Write(sOut, 0, 12)
+            Try
+                SerialPort1.Write(sOut, 0, 12)
+            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
+                SerialPort1.Close()
+                Connected = 0
+                connectImage()
+            End Try
         End If
 
         ' Indicators for the Shift and Ctrl slots: Green and Maroon when released, LimeGreen and
@@ -378,7 +391,13 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            SerialPort1.Write(sOut, 0, 12)
+            Try
+                SerialPort1.Write(sOut, 0, 12)
+            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
+                SerialPort1.Close()
+                Connected = 0
+                connectImage()
+            End Try
         End If
 
         If keystatus(keylistzx(16)) = 1 Then
@@ -431,10 +450,15 @@ Public Class Form1
     ''' <summary>
     ''' Closes the port while another window has focus, but leaves Connected at 1 so Form1_GotFocus
     ''' can reopen it. Focus moving to the form's own menu keeps the port open for Timer1_Tick.
+    ''' Every key is released first, as key releases now go to the other window.
     ''' </summary>
     Private Sub Form1_LostFocus(sender As Object, e As EventArgs) Handles Me.LostFocus
 
         If SerialPort1.IsOpen And Not MenuStrip1.ContainsFocus Then
+            For i = 0 To 255
+                keystatus(i) = 1
+            Next
+            Form1_KeyUp(Me, New KeyEventArgs(Keys.None))
             SerialPort1.Close()
             focusconnect = 0
             connectImage()
@@ -445,12 +469,16 @@ Public Class Form1
 
     ''' <summary>
     ''' Reopens only if the user had connected. Disconnect sets Connected to 0, so a later focus
-    ''' gain leaves the port closed.
+    ''' gain leaves the port closed. A port that is gone or in use disconnects the user.
     ''' </summary>
     Private Sub Form1_GotFocus(sender As Object, e As EventArgs) Handles Me.GotFocus
         If Not (SerialPort1.IsOpen) Then
             If Connected = 1 Then
-                SerialPort1.Open()
+                Try
+                    SerialPort1.Open()
+                Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is UnauthorizedAccessException
+                    Connected = 0
+                End Try
                 focusconnect = 1
                 connectImage()
             End If
@@ -459,13 +487,17 @@ Public Class Form1
 
     ''' <summary>
     ''' Does nothing while the port is open or no port name is set. The rate is forced to 115200 on
-    ''' each connect.
+    ''' each connect. A port that is gone or in use leaves the user disconnected.
     ''' </summary>
     Private Sub ConnectToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ConnectToolStripMenuItem.Click
         If Not (SerialPort1.IsOpen) And SerialPort1.PortName <> "" Then
             SerialPort1.BaudRate = 115200
-            SerialPort1.Open()
-            Connected = 1
+            Try
+                SerialPort1.Open()
+                Connected = 1
+                focusconnect = 1
+            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is UnauthorizedAccessException
+            End Try
             connectImage()
         End If
     End Sub
@@ -522,8 +554,7 @@ Public Class Form1
         keystatus(keylistzx(17)) = ss
 
 
-        ' Bytes 0 and 1 are not rebuilt here; the frame keeps the header last written by another
-        ' handler.
+        ' Bytes 0 and 1 are not rebuilt here; the frame keeps the header that Form1_Load wrote.
         sOut(2) = (1 * keystatus(37)) Or (2 * keystatus(38)) Or (4 * keystatus(39)) Or (8 * keystatus(40)) Or (16 * keystatus(41)) Or 192
         sOut(3) = (1 * keystatus(26)) Or (2 * keystatus(27)) Or (4 * keystatus(28)) Or (8 * keystatus(29)) Or (16 * keystatus(30)) Or 192
         sOut(4) = (1 * keystatus(13)) Or (2 * keystatus(14)) Or (4 * keystatus(15)) Or (8 * keystatus(16)) Or (16 * keystatus(17)) Or 192
@@ -540,7 +571,13 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            SerialPort1.Write(sOut, 0, 12)
+            Try
+                SerialPort1.Write(sOut, 0, 12)
+            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
+                SerialPort1.Close()
+                Connected = 0
+                connectImage()
+            End Try
         End If
 
         For i = 0 To 11
@@ -579,7 +616,13 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            SerialPort1.Write(sOut, 0, 12)
+            Try
+                SerialPort1.Write(sOut, 0, 12)
+            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
+                SerialPort1.Close()
+                Connected = 0
+                connectImage()
+            End Try
         End If
 
         For i = 0 To 11
@@ -617,7 +660,13 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            SerialPort1.Write(sOut, 0, 12)
+            Try
+                SerialPort1.Write(sOut, 0, 12)
+            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
+                SerialPort1.Close()
+                Connected = 0
+                connectImage()
+            End Try
         End If
 
         For i = 0 To 11
@@ -653,7 +702,13 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            SerialPort1.Write(sOut, 0, 12)
+            Try
+                SerialPort1.Write(sOut, 0, 12)
+            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
+                SerialPort1.Close()
+                Connected = 0
+                connectImage()
+            End Try
         End If
 
         For i = 0 To 11
@@ -744,7 +799,8 @@ Public Class Form1
         keystatus(keylistzx(17)) = ss
 
 
-        ' Bytes 0, 1 and 11 are not rebuilt here; they keep the values another handler last wrote.
+        ' Bytes 0, 1 and 11 are not rebuilt here; they keep the values Form1_Load or another handler
+        ' last wrote.
         sOut(2) = (1 * keystatus(37)) Or (2 * keystatus(38)) Or (4 * keystatus(39)) Or (8 * keystatus(40)) Or (16 * keystatus(41)) Or 192
         sOut(3) = (1 * keystatus(26)) Or (2 * keystatus(27)) Or (4 * keystatus(28)) Or (8 * keystatus(29)) Or (16 * keystatus(30)) Or 192
         sOut(4) = (1 * keystatus(13)) Or (2 * keystatus(14)) Or (4 * keystatus(15)) Or (8 * keystatus(16)) Or (16 * keystatus(17)) Or 192
@@ -760,7 +816,13 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            SerialPort1.Write(sOut, 0, 12)
+            Try
+                SerialPort1.Write(sOut, 0, 12)
+            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
+                SerialPort1.Close()
+                Connected = 0
+                connectImage()
+            End Try
         End If
 
         For i = 0 To 11
@@ -842,13 +904,13 @@ Public Class Form1
                 Label20.Text = "INV.VIDEO"
             End If
             If (tx > 307) And (tx < 357) Then
-                Label17.Text = "5 (53) & LEFT"
+                Label17.Text = "5 (53) && LEFT"
                 Label18.Text = "5"
                 Label19.Text = "%"
                 Label20.Text = "LEFT"
             End If
             If (tx > 377) And (tx < 427) Then
-                Label17.Text = "6 (54) & DOWN"
+                Label17.Text = "6 (54) && DOWN"
                 Label18.Text = "6"
                 ' A Label treats a single & as a mnemonic marker, so && is needed to show one
                 ' ampersand.
@@ -856,13 +918,13 @@ Public Class Form1
                 Label20.Text = "DOWN"
             End If
             If (tx > 446) And (tx < 496) Then
-                Label17.Text = "7 (55) & UP & '"
+                Label17.Text = "7 (55) && UP && '"
                 Label18.Text = "7"
                 Label19.Text = "`"
                 Label20.Text = "UP"
             End If
             If (tx > 515) And (tx < 565) Then
-                Label17.Text = "8 (56) & RIGHT"
+                Label17.Text = "8 (56) && RIGHT"
                 Label18.Text = "8"
                 Label19.Text = "("
                 Label20.Text = "RIGHT"
@@ -1132,7 +1194,13 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            SerialPort1.Write(sOut, 0, 12)
+            Try
+                SerialPort1.Write(sOut, 0, 12)
+            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
+                SerialPort1.Close()
+                Connected = 0
+                connectImage()
+            End Try
         End If
 
         If keystatus(keylistzx(16)) = 1 Then

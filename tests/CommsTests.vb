@@ -26,6 +26,11 @@ Public Class CommsTests
     <Fact>
     Sub ConnectOpensThePortAndDisconnectClosesIt()
         Using form = Shown()
+            ' The designer's COM5 is not on this machine: Connect leaves the user disconnected.
+            form.ConnectToolStripMenuItem.PerformClick()
+            Assert.False(form.SerialPort1.IsOpen)
+            Assert.True(form.PictureBox3.Visible)
+
             form.SerialPort1.BaudRate = 9600
             Connect(form)
             Assert.True(form.SerialPort1.IsOpen)
@@ -40,6 +45,21 @@ Public Class CommsTests
                 Assert.True(form.PictureBox3.Visible)
                 Assert.False(form.PictureBox2.Visible)
             Next
+
+            ' An adapter unplugged while connected leaves the user disconnected at the next key.
+            Dim adapter = Process.Start("socat", "pty,raw,echo=0,link=/tmp/unplugged pty,raw,echo=0")
+            Do Until IO.File.Exists("/tmp/unplugged")
+                Pump(50)
+            Loop
+            Pump(300)
+            form.SerialPort1.PortName = "/tmp/unplugged"
+            form.ConnectToolStripMenuItem.PerformClick()
+            Assert.True(form.PictureBox2.Visible)
+            adapter.Kill()
+            adapter.WaitForExit()
+            Press(form, Keys.B)
+            Assert.False(form.SerialPort1.IsOpen)
+            Assert.True(form.PictureBox3.Visible)
         End Using
     End Sub
 
@@ -60,6 +80,15 @@ Public Class CommsTests
             Raise(form, "GotFocus", EventArgs.Empty)
             Assert.False(form.SerialPort1.IsOpen)
             Assert.True(form.PictureBox3.Visible)
+
+            ' The adapter is gone when the focus comes back: the user is left disconnected.
+            Connect(form)
+            Raise(form, "LostFocus", EventArgs.Empty)
+            form.SerialPort1.PortName = "/dev/ttyUSB9"
+            Raise(form, "GotFocus", EventArgs.Empty)
+            Assert.False(form.SerialPort1.IsOpen)
+            Assert.True(form.PictureBox3.Visible)
+            Assert.Empty(FramesOf(Sub() Press(form, Keys.A)))
         End Using
     End Sub
 

@@ -14,7 +14,9 @@ Public Class PictureTests
 
     <Fact>
     Sub ClickOnAKeyPressesAndReleasesIt()
-        Using form = Connected()
+        ' The click is the first input after Connect, so its frame is the first that is built.
+        Using form = Shown()
+            Connect(form)
             Assert.Equal({Frame(4, 222)}, Down(form, form.PictureBox1, 90, 290))
             Assert.Equal({Released}, Up(form, form.PictureBox1))
         End Using
