@@ -129,6 +129,20 @@ Public Class Form1
     End Sub
 
 
+    ''' <summary>
+    ''' Writes the 12-byte frame. A port that fails the write, as when its adapter is unplugged, is
+    ''' closed and the user disconnected.
+    ''' </summary>
+    Private Sub writeFrame()
+        Try
+            SerialPort1.Write(sOut, 0, 12)
+        Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
+            SerialPort1.Close()
+            Connected = 0
+            connectImage()
+        End Try
+    End Sub
+
     Private Sub MenuItem_Click()
     End Sub
 
@@ -247,16 +261,9 @@ Public Class Form1
             If lastsOut(i) <> sOut(i) Then changed = 1
         Next
 
-        ' Nothing is written while not connected, even though the frame changed. A port that fails
-        ' the write, as when its adapter is unplugged, is closed and the user disconnected.
+        ' Nothing is written while not connected, even though the frame changed.
         If (changed = 1) And (Connected = 1) Then
-            Try
-                SerialPort1.Write(sOut, 0, 12)
-            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
-                SerialPort1.Close()
-                Connected = 0
-                connectImage()
-            End Try
+            writeFrame()
         End If
 
         ' Indicators for the Shift and Ctrl slots: Green and Maroon when released, LimeGreen and
@@ -391,13 +398,7 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            Try
-                SerialPort1.Write(sOut, 0, 12)
-            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
-                SerialPort1.Close()
-                Connected = 0
-                connectImage()
-            End Try
+            writeFrame()
         End If
 
         If keystatus(keylistzx(16)) = 1 Then
@@ -571,13 +572,7 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            Try
-                SerialPort1.Write(sOut, 0, 12)
-            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
-                SerialPort1.Close()
-                Connected = 0
-                connectImage()
-            End Try
+            writeFrame()
         End If
 
         For i = 0 To 11
@@ -616,13 +611,7 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            Try
-                SerialPort1.Write(sOut, 0, 12)
-            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
-                SerialPort1.Close()
-                Connected = 0
-                connectImage()
-            End Try
+            writeFrame()
         End If
 
         For i = 0 To 11
@@ -660,13 +649,7 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            Try
-                SerialPort1.Write(sOut, 0, 12)
-            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
-                SerialPort1.Close()
-                Connected = 0
-                connectImage()
-            End Try
+            writeFrame()
         End If
 
         For i = 0 To 11
@@ -702,13 +685,7 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            Try
-                SerialPort1.Write(sOut, 0, 12)
-            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
-                SerialPort1.Close()
-                Connected = 0
-                connectImage()
-            End Try
+            writeFrame()
         End If
 
         For i = 0 To 11
@@ -816,13 +793,7 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            Try
-                SerialPort1.Write(sOut, 0, 12)
-            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
-                SerialPort1.Close()
-                Connected = 0
-                connectImage()
-            End Try
+            writeFrame()
         End If
 
         For i = 0 To 11
@@ -1194,13 +1165,7 @@ Public Class Form1
         Next
 
         If (changed = 1) And (Connected = 1) Then
-            Try
-                SerialPort1.Write(sOut, 0, 12)
-            Catch ex As Exception When TypeOf ex Is IO.IOException Or TypeOf ex Is TimeoutException
-                SerialPort1.Close()
-                Connected = 0
-                connectImage()
-            End Try
+            writeFrame()
         End If
 
         If keystatus(keylistzx(16)) = 1 Then
