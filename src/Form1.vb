@@ -63,10 +63,6 @@ Public Class Form1
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
 
-        Dim ComputerNameString As Integer
-
-
-
         cs = 1
         ss = 1
 
@@ -76,8 +72,7 @@ Public Class Form1
         emutype = 3
         lastemutype = emutype
 
-        ComputerNameString = My.Computer.Keyboard.GetHashCode
-        Label1.Text = ComputerNameString.ToString
+        Label1.Text = My.Computer.Keyboard.GetHashCode.ToString
 
         focusconnect = 1
 
