@@ -540,10 +540,6 @@ Public Class Form1
     ''' whatever emutype is.
     ''' </summary>
     Private Sub PictureBox5_MouseDown(sender As Object, e As MouseEventArgs) Handles PictureBox5.MouseDown
-        Dim key As Byte
-
-        key = keylistzx(112)
-
         keystatus(49) = 0
 
         keystatus(keylistzx(16)) = cs
@@ -580,10 +576,6 @@ Public Class Form1
     ''' Releases slot 49. cs and ss are reapplied but not cleared, so a latched shift stays latched.
     ''' </summary>
     Private Sub PictureBox5_MouseUp(sender As Object, e As MouseEventArgs) Handles PictureBox5.MouseUp
-        Dim key As Byte
-
-        key = keylistzx(112)
-
         keystatus(49) = 1
 
         keystatus(keylistzx(16)) = cs
@@ -618,10 +610,6 @@ Public Class Form1
     ''' The F2 picture works the same as PictureBox5, but on slot 50, bit 1 of byte 11.
     ''' </summary>
     Private Sub PictureBox6_MouseDown(sender As Object, e As MouseEventArgs) Handles PictureBox6.MouseDown
-        Dim key As Byte
-
-        key = keylistzx(113)
-
         keystatus(50) = 0
 
         keystatus(keylistzx(16)) = cs
@@ -654,10 +642,6 @@ Public Class Form1
     End Sub
 
     Private Sub PictureBox6_MouseUp(sender As Object, e As MouseEventArgs) Handles PictureBox6.MouseUp
-        Dim key As Byte
-
-        key = keylistzx(113)
-
         keystatus(50) = 1
 
         keystatus(keylistzx(16)) = cs
