@@ -264,7 +264,7 @@ Public Class Form1
         ' Indicators for the Shift and Ctrl slots: Green and Maroon when released, LimeGreen and
         ' Red when pressed. ForeColor equals BackColor, so the label's spaces show as a solid
         ' block.
-        If keystatus(keylistzx(16)) = 1 Then
+        If keystatus(keylistzx(Keys.ShiftKey)) = 1 Then
             Label21.BackColor = Color.Green
             Label21.ForeColor = Color.Green
         Else
@@ -272,7 +272,7 @@ Public Class Form1
             Label21.ForeColor = Color.LimeGreen
         End If
 
-        If keystatus(keylistzx(17)) = 1 Then
+        If keystatus(keylistzx(Keys.ControlKey)) = 1 Then
             Label22.BackColor = Color.Maroon
             Label22.ForeColor = Color.Maroon
         Else
@@ -396,7 +396,7 @@ Public Class Form1
             writeFrame()
         End If
 
-        If keystatus(keylistzx(16)) = 1 Then
+        If keystatus(keylistzx(Keys.ShiftKey)) = 1 Then
             Label21.BackColor = Color.Green
             Label21.ForeColor = Color.Green
         Else
@@ -404,7 +404,7 @@ Public Class Form1
             Label21.ForeColor = Color.LimeGreen
         End If
 
-        If keystatus(keylistzx(17)) = 1 Then
+        If keystatus(keylistzx(Keys.ControlKey)) = 1 Then
             Label22.BackColor = Color.Maroon
             Label22.ForeColor = Color.Maroon
         Else
@@ -542,8 +542,8 @@ Public Class Form1
     Private Sub PictureBox5_MouseDown(sender As Object, e As MouseEventArgs) Handles PictureBox5.MouseDown
         keystatus(49) = 0
 
-        keystatus(keylistzx(16)) = cs
-        keystatus(keylistzx(17)) = ss
+        keystatus(keylistzx(Keys.ShiftKey)) = cs
+        keystatus(keylistzx(Keys.ControlKey)) = ss
 
 
         ' Bytes 0 and 1 are not rebuilt here; the frame keeps the header that Form1_Load wrote.
@@ -578,8 +578,8 @@ Public Class Form1
     Private Sub PictureBox5_MouseUp(sender As Object, e As MouseEventArgs) Handles PictureBox5.MouseUp
         keystatus(49) = 1
 
-        keystatus(keylistzx(16)) = cs
-        keystatus(keylistzx(17)) = ss
+        keystatus(keylistzx(Keys.ShiftKey)) = cs
+        keystatus(keylistzx(Keys.ControlKey)) = ss
 
 
         sOut(2) = (1 * keystatus(37)) Or (2 * keystatus(38)) Or (4 * keystatus(39)) Or (8 * keystatus(40)) Or (16 * keystatus(41)) Or 192
@@ -612,8 +612,8 @@ Public Class Form1
     Private Sub PictureBox6_MouseDown(sender As Object, e As MouseEventArgs) Handles PictureBox6.MouseDown
         keystatus(50) = 0
 
-        keystatus(keylistzx(16)) = cs
-        keystatus(keylistzx(17)) = ss
+        keystatus(keylistzx(Keys.ShiftKey)) = cs
+        keystatus(keylistzx(Keys.ControlKey)) = ss
 
 
         sOut(2) = (1 * keystatus(37)) Or (2 * keystatus(38)) Or (4 * keystatus(39)) Or (8 * keystatus(40)) Or (16 * keystatus(41)) Or 192
@@ -644,8 +644,8 @@ Public Class Form1
     Private Sub PictureBox6_MouseUp(sender As Object, e As MouseEventArgs) Handles PictureBox6.MouseUp
         keystatus(50) = 1
 
-        keystatus(keylistzx(16)) = cs
-        keystatus(keylistzx(17)) = ss
+        keystatus(keylistzx(Keys.ShiftKey)) = cs
+        keystatus(keylistzx(Keys.ControlKey)) = ss
 
 
         sOut(2) = (1 * keystatus(37)) Or (2 * keystatus(38)) Or (4 * keystatus(39)) Or (8 * keystatus(40)) Or (16 * keystatus(41)) Or 192
@@ -751,8 +751,8 @@ Public Class Form1
         keystatus(key) = 0
 
         ' The latches overwrite any shift state left in these slots by the PC keyboard.
-        keystatus(keylistzx(16)) = cs
-        keystatus(keylistzx(17)) = ss
+        keystatus(keylistzx(Keys.ShiftKey)) = cs
+        keystatus(keylistzx(Keys.ControlKey)) = ss
 
 
         ' Bytes 0, 1 and 11 are not rebuilt here; they keep the values Form1_Load or another handler
@@ -779,7 +779,7 @@ Public Class Form1
             lastsOut(i) = sOut(i)
         Next
 
-        If keystatus(keylistzx(16)) = 1 Then
+        If keystatus(keylistzx(Keys.ShiftKey)) = 1 Then
             Label21.BackColor = Color.Green
             Label21.ForeColor = Color.Green
         Else
@@ -787,7 +787,7 @@ Public Class Form1
             Label21.ForeColor = Color.LimeGreen
         End If
 
-        If keystatus(keylistzx(17)) = 1 Then
+        If keystatus(keylistzx(Keys.ControlKey)) = 1 Then
             Label22.BackColor = Color.Maroon
             Label22.ForeColor = Color.Maroon
         Else
@@ -1125,8 +1125,8 @@ Public Class Form1
             cs = 1
         End If
 
-        keystatus(keylistzx(17)) = ss
-        keystatus(keylistzx(16)) = cs
+        keystatus(keylistzx(Keys.ControlKey)) = ss
+        keystatus(keylistzx(Keys.ShiftKey)) = cs
 
 
         sOut(2) = (1 * keystatus(37)) Or (2 * keystatus(38)) Or (4 * keystatus(39)) Or (8 * keystatus(40)) Or (16 * keystatus(41)) Or 192
@@ -1147,7 +1147,7 @@ Public Class Form1
             writeFrame()
         End If
 
-        If keystatus(keylistzx(16)) = 1 Then
+        If keystatus(keylistzx(Keys.ShiftKey)) = 1 Then
             Label21.BackColor = Color.Green
             Label21.ForeColor = Color.Green
         Else
@@ -1155,7 +1155,7 @@ Public Class Form1
             Label21.ForeColor = Color.LimeGreen
         End If
 
-        If keystatus(keylistzx(17)) = 1 Then
+        If keystatus(keylistzx(Keys.ControlKey)) = 1 Then
             Label22.BackColor = Color.Maroon
             Label22.ForeColor = Color.Maroon
         Else
