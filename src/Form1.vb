@@ -691,59 +691,59 @@ Public Class Form1
         ' Bounds are strict, so a pixel on a box edge or in a gap between keys leaves mouseButton
         ' at 255.
         If (ty > 201) And (ty < 243) Then
-            If (tx > 31) And (tx < 81) Then mouseButton = 49
-            If (tx > 100) And (tx < 150) Then mouseButton = 50
-            If (tx > 169) And (tx < 219) Then mouseButton = 51
-            If (tx > 239) And (tx < 289) Then mouseButton = 52
-            If (tx > 307) And (tx < 357) Then mouseButton = 53
-            If (tx > 377) And (tx < 427) Then mouseButton = 54
-            If (tx > 446) And (tx < 496) Then mouseButton = 55
-            If (tx > 515) And (tx < 565) Then mouseButton = 56
-            If (tx > 583) And (tx < 633) Then mouseButton = 57
-            If (tx > 650) And (tx < 700) Then mouseButton = 48
+            If (tx > 31) And (tx < 81) Then mouseButton = Keys.D1
+            If (tx > 100) And (tx < 150) Then mouseButton = Keys.D2
+            If (tx > 169) And (tx < 219) Then mouseButton = Keys.D3
+            If (tx > 239) And (tx < 289) Then mouseButton = Keys.D4
+            If (tx > 307) And (tx < 357) Then mouseButton = Keys.D5
+            If (tx > 377) And (tx < 427) Then mouseButton = Keys.D6
+            If (tx > 446) And (tx < 496) Then mouseButton = Keys.D7
+            If (tx > 515) And (tx < 565) Then mouseButton = Keys.D8
+            If (tx > 583) And (tx < 633) Then mouseButton = Keys.D9
+            If (tx > 650) And (tx < 700) Then mouseButton = Keys.D0
         End If
 
         If (ty > 273) And (ty < 313) Then
-            If (tx > 67) And (tx < 117) Then mouseButton = 81
-            If (tx > 137) And (tx < 187) Then mouseButton = 87
-            If (tx > 206) And (tx < 256) Then mouseButton = 69
-            If (tx > 275) And (tx < 325) Then mouseButton = 82
-            If (tx > 344) And (tx < 394) Then mouseButton = 84
-            If (tx > 413) And (tx < 463) Then mouseButton = 89
-            If (tx > 482) And (tx < 532) Then mouseButton = 85
-            If (tx > 550) And (tx < 600) Then mouseButton = 73
-            If (tx > 619) And (tx < 669) Then mouseButton = 79
-            If (tx > 686) And (tx < 736) Then mouseButton = 80
+            If (tx > 67) And (tx < 117) Then mouseButton = Keys.Q
+            If (tx > 137) And (tx < 187) Then mouseButton = Keys.W
+            If (tx > 206) And (tx < 256) Then mouseButton = Keys.E
+            If (tx > 275) And (tx < 325) Then mouseButton = Keys.R
+            If (tx > 344) And (tx < 394) Then mouseButton = Keys.T
+            If (tx > 413) And (tx < 463) Then mouseButton = Keys.Y
+            If (tx > 482) And (tx < 532) Then mouseButton = Keys.U
+            If (tx > 550) And (tx < 600) Then mouseButton = Keys.I
+            If (tx > 619) And (tx < 669) Then mouseButton = Keys.O
+            If (tx > 686) And (tx < 736) Then mouseButton = Keys.P
         End If
 
         If (ty > 343) And (ty < 383) Then
-            If (tx > 88) And (tx < 138) Then mouseButton = 65
-            If (tx > 157) And (tx < 207) Then mouseButton = 83
-            If (tx > 226) And (tx < 276) Then mouseButton = 68
-            If (tx > 296) And (tx < 346) Then mouseButton = 70
-            If (tx > 364) And (tx < 415) Then mouseButton = 71
-            If (tx > 433) And (tx < 483) Then mouseButton = 72
-            If (tx > 502) And (tx < 552) Then mouseButton = 74
-            If (tx > 572) And (tx < 622) Then mouseButton = 75
-            If (tx > 639) And (tx < 689) Then mouseButton = 76
-            If (tx > 706) And (tx < 756) Then mouseButton = 13
+            If (tx > 88) And (tx < 138) Then mouseButton = Keys.A
+            If (tx > 157) And (tx < 207) Then mouseButton = Keys.S
+            If (tx > 226) And (tx < 276) Then mouseButton = Keys.D
+            If (tx > 296) And (tx < 346) Then mouseButton = Keys.F
+            If (tx > 364) And (tx < 415) Then mouseButton = Keys.G
+            If (tx > 433) And (tx < 483) Then mouseButton = Keys.H
+            If (tx > 502) And (tx < 552) Then mouseButton = Keys.J
+            If (tx > 572) And (tx < 622) Then mouseButton = Keys.K
+            If (tx > 639) And (tx < 689) Then mouseButton = Keys.L
+            If (tx > 706) And (tx < 756) Then mouseButton = Keys.Enter
         End If
 
         If (ty > 413) And (ty < 453) Then
             ' The Caps Shift area toggles its latch instead of setting mouseButton, so a click
             ' there presses no other key. Clicking it again unlatches it.
             If (tx > 40) And (tx < 102) Then If cs = 0 Then cs = 1 Else cs = 0
-            If (tx > 121) And (tx < 171) Then mouseButton = 90
-            If (tx > 191) And (tx < 241) Then mouseButton = 88
-            If (tx > 259) And (tx < 309) Then mouseButton = 67
-            If (tx > 329) And (tx < 379) Then mouseButton = 86
-            If (tx > 398) And (tx < 448) Then mouseButton = 66
-            If (tx > 467) And (tx < 517) Then mouseButton = 78
-            If (tx > 536) And (tx < 586) Then mouseButton = 77
+            If (tx > 121) And (tx < 171) Then mouseButton = Keys.Z
+            If (tx > 191) And (tx < 241) Then mouseButton = Keys.X
+            If (tx > 259) And (tx < 309) Then mouseButton = Keys.C
+            If (tx > 329) And (tx < 379) Then mouseButton = Keys.V
+            If (tx > 398) And (tx < 448) Then mouseButton = Keys.B
+            If (tx > 467) And (tx < 517) Then mouseButton = Keys.N
+            If (tx > 536) And (tx < 586) Then mouseButton = Keys.M
             ' Symbol Shift toggles its latch the same way. When both are latched, the pair is held
             ' together for the length of this click.
             If (tx > 606) And (tx < 656) Then If ss = 0 Then ss = 1 Else ss = 0
-            If (tx > 673) And (tx < 760) Then mouseButton = 32
+            If (tx > 673) And (tx < 760) Then mouseButton = Keys.Space
         End If
 
         Dim key As Byte
